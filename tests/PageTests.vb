@@ -61,4 +61,24 @@ Public Class PageTests
         Assert.Equal(2, TodayDates.Matches(result).Count)
         Assert.Contains("name=""rptCategory$ctl00$chkRoWSelect"" checked=""checked""", result)
     End Sub
+
+    <Fact>
+    Public Sub Browser_DatePickerSelectAllAndWarning()
+        Dim options As New ChromeOptions With {.BinaryLocation = "/usr/bin/chromium"}
+        options.AddArguments("--headless", "--no-sandbox", "--disable-gpu", "--disable-background-networking", "--disable-component-update", "--disable-sync", "--no-first-run")
+        Using browser As New ChromeDriver(ChromeDriverService.CreateDefaultService("/usr/bin"), options)
+            browser.Manage().Timeouts().ImplicitWait = TimeSpan.FromSeconds(10)
+            browser.Navigate().GoToUrl(PageUrl)
+            browser.FindElement(By.Name("user")).SendKeys("ann" + Keys.Enter)
+            browser.FindElement(By.Id("chkSelectAll1")).Click()
+            Assert.All(browser.FindElements(By.CssSelector("#tblCategory tbody input")), Sub(box) Assert.True(box.Selected))
+            browser.FindElement(By.Id("txtFromDate")).Click()
+            browser.FindElement(By.CssSelector("#ui-datepicker-div .ui-datepicker-calendar"))
+            Dim toDate = browser.FindElement(By.Id("txtToDate"))
+            toDate.Clear()
+            toDate.SendKeys("01/01/2000" + Keys.Escape)
+            browser.FindElement(By.Id("btnShow")).Click()
+            Assert.Contains("Please select a valid date range..", browser.FindElement(By.ClassName("ui-dialog")).Text)
+        End Using
+    End Sub
 End Class
