@@ -9,6 +9,7 @@ Public Class GenFunction
     Public Sub CheckSession()
         If HttpContext.Current.Session("UserName") Is Nothing Then
             HttpContext.Current.Response.Redirect(Security.FormsAuthentication.LoginUrl + "?ReturnUrl=" + HttpUtility.UrlEncode(HttpContext.Current.Request.RawUrl), False)
+            ' The page goes on after the redirect here, so it renders nothing.
             CType(HttpContext.Current.Handler, UI.Page).Visible = False
         End If
     End Sub
