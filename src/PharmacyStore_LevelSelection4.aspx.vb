@@ -133,7 +133,7 @@ Public Class PharmacyStore_LevelSelection4
     ''' and stops.
     ''' </summary>
     Private Sub Showselectionprocess()
-        Dim bmon As Boolean = False
+        Dim bCategorySelected As Boolean = False
 
         Dim frmdate, todate As Date
 
@@ -155,15 +155,15 @@ Public Class PharmacyStore_LevelSelection4
             ' Every repeater item must contain a "chkRoWSelect" checkbox. If one is missing,
             ' reading Checked throws.
             If CType(rptCategory.Items(i).FindControl("chkRoWSelect"), CheckBox).Checked = True Then
-                bmon = True
+                bCategorySelected = True
                 Exit For
             Else
-                bmon = False
+                bCategorySelected = False
             End If
 
         Next
 
-        If bmon = True Then
+        If bCategorySelected = True Then
 
             ' Ticked generics are only counted. No minimum is required.
             For i As Integer = 0 To rptGeneric.Items.Count - 1
